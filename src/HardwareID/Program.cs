@@ -9,7 +9,7 @@ namespace HardwareID
         static void Main(string[] args)
         {
            
-                string name = (string)System.Environment.MachineName;
+                string name = System.Environment.MachineName;
 
                 string cpuserialnum = "";
                 ManagementObjectSearcher mos = new ManagementObjectSearcher("Select ProcessorID From Win32_processor");
